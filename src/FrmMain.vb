@@ -91,7 +91,8 @@ Public Class FrmMain
         Try
             Dim HttpWRQ As HttpWebRequest = WebRequest.Create(URL)
             Dim HttpWRS As HttpWebResponse = HttpWRQ.GetResponse
-            Return CInt(HttpWRS.ContentLength)
+            Getsize = CInt(HttpWRS.ContentLength)
+            HttpWRS.Close()
         Catch ex As Exception
             Return 0
         End Try
@@ -234,7 +235,7 @@ Public Class FrmMain
         Me.BtnScan.Enabled = False
         Try
             Me.ListView1.Items.Clear()
-            For Each Ctrl In Me.ListView1.Controls
+            For Each Ctrl In New ArrayList(Me.ListView1.Controls)
                 Me.ListView1.RemoveEmbeddedControl(Ctrl)
             Next
             If TxtURL.Text = Nothing Then MsgBox("Please enter address") : Exit Sub
@@ -247,6 +248,7 @@ Public Class FrmMain
             Dim BufferRichBox1 As New RichTextBox
             Dim BufferRichBox2 As New RichTextBox
             BufferRichBox1.Text = Reader.ReadToEnd()
+            Reader.Close()
             For i = 0 To BufferRichBox1.Lines.Count - 1
                 If InStr(BufferRichBox1.Lines.GetValue(i), "c.youtube.com") Then
                     BufferRichBox2.Text = BufferRichBox1.Lines.GetValue(i)
