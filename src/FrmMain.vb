@@ -393,7 +393,6 @@ skip:
         End If
     End Sub
     Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Me.Dispose()
         On Error Resume Next
     End Sub
     ''' <summary>
@@ -490,7 +489,6 @@ skip:
         On Error Resume Next
     End Sub
     Private Sub ListView1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.Disposed
-        Me.ListView1.Dispose()
         On Error Resume Next
     End Sub
     Private Sub ListView1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
@@ -509,7 +507,6 @@ skip:
         On Error Resume Next
     End Sub
     Private Sub BackgroundWorkerEX1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles BackgroundWorkerEX1.Disposed
-        Me.BackgroundWorkerEX1.Dispose()
         On Error Resume Next
     End Sub
     Private Sub BackgroundWorkerEX1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerEX1.DoWork
@@ -519,19 +516,15 @@ skip:
         On Error Resume Next
     End Sub
     Private Sub LblStatus_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblStatus.Disposed
-        Me.LblStatus.Dispose()
         On Error Resume Next
     End Sub
     Private Sub LblName_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblName.Disposed
-        Me.LblName.Dispose()
         On Error Resume Next
     End Sub
     Private Sub LblSize_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblSize.Disposed
-        Me.LblSize.Dispose()
         On Error Resume Next
     End Sub
     Private Sub LblInfo_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblInfo.Disposed
-        Me.LblInfo.Dispose()
         On Error Resume Next
     End Sub
     ''' <summary>
