@@ -32,6 +32,22 @@ Public Class FrmMain
     ''' </summary>
     Public Sub ChangeTexts(ByVal sender As Object, ByVal URL As String, ByVal position As Integer, ByVal length As Long, ByVal percent As Integer, ByVal speed As Double, ByVal Row As Integer)
         On Error Resume Next
+        ' The progress bar is found by Name, which LinkLabel_Click sets to the URL. Its Row is
+        ' copied back to the worker first, so after a column sort this update already targets the
+        ' row the item moved to.
+        Dim Controls As IEnumerator = Me.ListView1.Controls.GetEnumerator
+        Dim Item As Object
+        While Controls.MoveNext
+            Item = Controls.Current
+            If Item.Name = URL Then
+                Item.Value = percent
+                sender.Row = Item.Row
+                Row = Item.Row
+            End If
+        End While
+        If TypeOf Controls Is IDisposable Then
+            TryCast(Controls, IDisposable).Dispose()
+        End If
         ListView1.Items(Row).SubItems(1).Text = ConvertByte(length)
         ListView1.Items(Row).SubItems(2).Text = percent
         ListView1.Items(Row).ToolTipText = ConvertByte(position) + " of " + ConvertByte(length) + " (" + CStr(percent) + " %)"
@@ -41,21 +57,6 @@ Public Class FrmMain
             ListView1.Items(Row).SubItems(3).Text = "calculating..."
         Else
             ListView1.Items(Row).SubItems(3).Text = ConvertByte(speed) + "/s"
-        End If
-        ' The progress bar is found by Name, which LinkLabel_Click sets to the URL. Its Row is
-        ' copied back to the worker, so after a column sort the next update targets the row the
-        ' item moved to.
-        Dim Controls As IEnumerator = Me.ListView1.Controls.GetEnumerator
-        Dim Item As Object
-        While Controls.MoveNext
-            Item = Controls.Current
-            If Item.Name = URL Then
-                Item.Value = percent
-                sender.Row = Item.Row
-            End If
-        End While
-        If TypeOf Controls Is IDisposable Then
-            TryCast(Controls, IDisposable).Dispose()
         End If
     End Sub
     ''' <summary>
@@ -120,7 +121,7 @@ Public Class FrmMain
             ' FileMode.Create overwrites an existing file of the same name.
             Dim FS As New FileStream(sender.SavePath, FileMode.Create)
             Dim SW As New Stopwatch
-            Dim Speed As Double = -1
+            Dim Speed As Double = 0
             Dim counting As Integer = 0
             Dim fullsize As Integer
             ' Progress is reported before the zero-length check, so the final totals reach the
