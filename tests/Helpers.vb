@@ -51,17 +51,16 @@ Module Helpers
     End Function
 
     ''' <summary>
-    ''' Runs the action; the message box it opens is closed here and its text returned.
+    ''' Runs the action; the first visible form of that type that it opens, such as a message box
+    ''' or a dialog, is handed to the answer, which closes it.
     ''' </summary>
-    Function AnswerMsgBox(ByVal action As Action) As String
-        Dim text As String = Nothing
+    Sub Answer(ByVal action As Action, ByVal typeName As String, ByVal answerIt As Action(Of Form))
         Dim watcher As New Timer With {.Interval = 50}
         AddHandler watcher.Tick, Sub()
                                      For Each f As Form In Application.OpenForms
-                                         If f.GetType().Name = "MessageBoxForm" Then
-                                             text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                         If f.GetType().Name = typeName AndAlso f.Visible Then
                                              watcher.Stop()
-                                             f.Close()
+                                             answerIt(f)
                                              Exit For
                                          End If
                                      Next
@@ -69,7 +68,22 @@ Module Helpers
         watcher.Start()
         action()
         watcher.Dispose()
+    End Sub
+
+    Function AnswerMsgBox(ByVal action As Action) As String
+        Dim text As String = Nothing
+        Answer(action, "MessageBoxForm", Sub(box)
+                                             text = Field(box, "msgbox_text")
+                                             box.Close()
+                                         End Sub)
         Return text
+    End Function
+
+    ''' <summary>
+    ''' A private field of Mono's own dialogs.
+    ''' </summary>
+    Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
     End Function
 
     ''' <summary>

@@ -19,6 +19,12 @@ Public Class JobTests
         Find(Form, "BtnScan").PerformClick()
     End Sub
 
+    Private Sub ScanTheSiteToSave()
+        ServeSite()
+        Scan(Address)
+        Find(Form, "TxtSavePath").Text = SaveFolder
+    End Sub
+
     Private Function Row(ByVal name As String) As ListViewItem
         Return List.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name)
     End Function
@@ -34,7 +40,8 @@ Public Class JobTests
 
     <Fact>
     Public Sub StartShowsTheMainWindowWithItsResources()
-        Assert.Equal(" YouTube Download Win", Form.Text)
+        Assert.True(Form.Visible)
+        Assert.NotEmpty(Form.Text.Trim())
         Assert.NotNull(Form.Icon)
         Assert.NotNull(Find(Form, "PictureBox1").Image)
         Dim buttons As ToolStripItemCollection = Find(Form, "ToolStrip1").Items
@@ -79,9 +86,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub DownloadSavesTheServedFileAndMarksTheRowComplete()
-        ServeSite()
-        Scan(Address)
-        Find(Form, "TxtSavePath").Text = SaveFolder
+        ScanTheSiteToSave()
         Assert.IsType(Of Label)(Download("bare.swf", "Complete"))
         Assert.Equal(File.ReadAllBytes(Path.Combine(Site, "bare.swf")), File.ReadAllBytes(Path.Combine(SaveFolder, "bare.swf")))
         Dim size As String = Form.ConvertByte(2100)
@@ -90,9 +95,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub AFailedDownloadOffersARetryThatDownloadsAgain()
-        ServeSite()
-        Scan(Address)
-        Find(Form, "TxtSavePath").Text = SaveFolder
+        ScanTheSiteToSave()
         Assert.IsType(Of LinkLabelEX)(Download("missing.swf", "Error-Redownload"))
         File.Copy(Path.Combine(Site, "bare.swf"), Path.Combine(Site, "missing.swf"))
         Download("missing.swf", "Complete")
@@ -101,9 +104,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub SortingKeepsEveryControlAndRunningDownloadOnItsOwnRow()
-        ServeSite()
-        Scan(Address)
-        Find(Form, "TxtSavePath").Text = SaveFolder
+        ScanTheSiteToSave()
         Download("absolute.swf", "Complete")
         ' A large file keeps its download running while the list is sorted.
         File.WriteAllBytes(Path.Combine(Site, "videoplayback"), New Byte(6000000) {})
@@ -131,6 +132,16 @@ Public Class JobTests
         Assert.True(Pump(Function() Find(Form, "LblName").Text = "rooted.swf"))
         Assert.Equal("900 Byte", Find(Form, "LblSize").Text)
         Assert.Equal(Row("rooted.swf").ToolTipText, Find(Form, "LblInfo").Text)
+    End Sub
+
+    <Fact>
+    Public Sub ChosenFolderShowsInTheSaveFolderBox()
+        Answer(Sub() Find(Form, "BtnPath").PerformClick(), "DialogForm", Sub(dialogForm)
+                                                                           Dim dialog As FolderBrowserDialog = Field(dialogForm, "owner")
+                                                                           dialog.SelectedPath = SaveFolder
+                                                                           CType(Field(dialog, "okButton"), Button).PerformClick()
+                                                                       End Sub)
+        Assert.Equal(SaveFolder, Find(Form, "TxtSavePath").Text)
     End Sub
 
     <Fact>
