@@ -104,8 +104,6 @@ Public Module APIs
             options.crText = ColorTranslator.ToWin32(color)
             options.iGlowSize = GlowSize
             Dim textRect As RECT
-            textRect.Left = 0
-            textRect.Top = 0
             textRect.Right = bounds.Width
             textRect.Bottom = bounds.Height
             DrawThemeTextEx(renderer.Handle, memHdc, 0, 0, text, -1, flags, textRect, options)

@@ -25,8 +25,12 @@ Public Class JobTests
         Find(Form, "TxtSavePath").Text = SaveFolder
     End Sub
 
+    Private Function Rows() As IEnumerable(Of ListViewItem)
+        Return List.Items.Cast(Of ListViewItem)()
+    End Function
+
     Private Function Row(ByVal name As String) As ListViewItem
-        Return List.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name)
+        Return Rows().Single(Function(i) i.Text = name)
     End Function
 
     ''' <summary>
@@ -66,8 +70,8 @@ Public Class JobTests
         Scan(Address)
         Scan(Address)
         Assert.Equal("Scan Finsh. Item Found = 6", Find(Form, "LblStatus").Text)
-        Dim rows = List.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "|" & i.SubItems(1).Text)
-        Assert.Equal({"Sample Clip.flv|" & Form.ConvertByte(1300), "absolute.swf|600 Byte", "dotted.swf|" & Form.ConvertByte(1100), "rooted.swf|900 Byte", "bare.swf|" & Form.ConvertByte(2100), "missing.swf|0 Byte"}, rows)
+        Dim listed = Rows().Select(Function(i) i.Text & "|" & i.SubItems(1).Text)
+        Assert.Equal({"Sample Clip.flv|" & Form.ConvertByte(1300), "absolute.swf|600 Byte", "dotted.swf|" & Form.ConvertByte(1100), "rooted.swf|900 Byte", "bare.swf|" & Form.ConvertByte(2100), "missing.swf|0 Byte"}, listed)
         ' Each row holds one Download link, and nothing of the first scan is left.
         Dim links = List.Controls.OfType(Of LinkLabelEX)().ToList()
         Assert.Equal(6, links.Count)
@@ -112,13 +116,13 @@ Public Class JobTests
         Dim percent As Func(Of Double) = Function() Val(Row("Sample Clip.flv").SubItems(2).Text)
         Assert.True(Pump(Function() percent() > 0))
         Raise(List, "OnColumnClick", New ColumnClickEventArgs(0))
-        Assert.Equal({"absolute.swf", "bare.swf", "dotted.swf", "missing.swf", "rooted.swf", "Sample Clip.flv"}, List.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.Equal({"absolute.swf", "bare.swf", "dotted.swf", "missing.swf", "rooted.swf", "Sample Clip.flv"}, Rows().Select(Function(i) i.Text))
         Dim before As Double = percent()
         Assert.True(Pump(Function() percent() > before + 1))
         Assert.Equal("600 Byte", Row("absolute.swf").SubItems(1).Text)
         Raise(List, "OnColumnClick", New ColumnClickEventArgs(0))
-        Assert.Equal({"Sample Clip.flv", "rooted.swf", "missing.swf", "dotted.swf", "bare.swf", "absolute.swf"}, List.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
-        Assert.True(Pump(Function() List.Items.Cast(Of ListViewItem)().All(Function(i) i.SubItems(2).Bounds = List.GetEmbeddedControl(2, i.Index).Bounds)))
+        Assert.Equal({"Sample Clip.flv", "rooted.swf", "missing.swf", "dotted.swf", "bare.swf", "absolute.swf"}, Rows().Select(Function(i) i.Text))
+        Assert.True(Pump(Function() Rows().All(Function(i) i.SubItems(2).Bounds = List.GetEmbeddedControl(2, i.Index).Bounds)))
         Assert.IsType(Of ProgressBarEX)(List.GetEmbeddedControl(2, Row("Sample Clip.flv").Index))
         Assert.IsType(Of Label)(List.GetEmbeddedControl(2, Row("absolute.swf").Index))
         Assert.True(Pump(Function() List.GetEmbeddedControl(2, Row("Sample Clip.flv").Index).Text = "Complete", 60))

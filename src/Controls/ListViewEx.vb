@@ -24,13 +24,10 @@ Public Class ListViewEx : Inherits ListView
     ''' Only controls added through AddEmbeddedControl are taken away; others are left alone.
     ''' </summary>
     Public Sub RemoveEmbeddedControl(ByVal c As Control)
-        For i As Integer = 0 To Embedded.Count - 1
-            If Embedded(i).Control Is c Then
-                Me.Controls.Remove(c)
-                Embedded.RemoveAt(i)
-                Exit Sub
-            End If
-        Next
+        Dim i As Integer = IndexOf(c)
+        If i < 0 Then Exit Sub
+        Me.Controls.Remove(c)
+        Embedded.RemoveAt(i)
     End Sub
     Public Function GetEmbeddedControl(ByVal col As Integer, ByVal row As Integer) As Control
         For Each ec As EmbeddedControl In Embedded
@@ -42,10 +39,12 @@ Public Class ListViewEx : Inherits ListView
     ''' The row index that the control's item has now, or -1 for a control that is not embedded.
     ''' </summary>
     Public Function GetNewRow(ByVal c As Object) As Integer
-        For Each ec As EmbeddedControl In Embedded
-            If ec.Control Is c Then Return ec.Item.Index
-        Next
-        Return -1
+        Dim i As Integer = IndexOf(c)
+        If i < 0 Then Return -1
+        Return Embedded(i).Item.Index
+    End Function
+    Private Function IndexOf(ByVal c As Object) As Integer
+        Return Embedded.FindIndex(Function(ec) ec.Control Is c)
     End Function
     ''' <summary>
     ''' Puts each embedded control over its item's cell. The first subitem's bounds span the whole
