@@ -14,8 +14,8 @@ Public Class RuleTests
         Assert.Equal(-1, Compare("2009-01-02", "2010-01-01"))
         ' As text "10" comes before "9"; as whole numbers it comes after.
         Assert.Equal(1, Compare("10", "9"))
-        ' Beyond Integer range the pair falls to text, where "3000000000" comes before "4".
-        Assert.Equal(-1, Compare("3000000000", "4"))
+        ' Numbers beyond Integer range still compare as numbers, not as text.
+        Assert.Equal(1, Compare("3000000000", "4"))
         Assert.Equal(-1, Compare("absolute.swf", "bare.swf"))
         Assert.Equal(-1, Compare("10", "9", SortOrder.Descending))
         Assert.Equal(0, Compare("7", "7", SortOrder.Descending))

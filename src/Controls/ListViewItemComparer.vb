@@ -23,10 +23,10 @@ Public Class ListViewItemComparer
             returnVal = DateTime.Compare(DateX, DateY)
         Catch
             Try
-                ' Implicit conversion throws on text that is not a number or lies outside Integer
-                ' range, such as "3000000000", so those pairs fall to text comparison.
-                Dim int64X As Integer = DirectCast(x, ListViewItem).SubItems(col).Text
-                Dim int64Y As Integer = DirectCast(y, ListViewItem).SubItems(col).Text
+                ' Implicit conversion throws on text that is not a number or lies outside Long
+                ' range, so those pairs fall to text comparison.
+                Dim int64X As Long = DirectCast(x, ListViewItem).SubItems(col).Text
+                Dim int64Y As Long = DirectCast(y, ListViewItem).SubItems(col).Text
                 If int64X < int64Y Then
                     returnVal = -1
                 ElseIf int64X = int64Y Then
