@@ -83,6 +83,8 @@ Public Class FrmMain
             Me.ListView1.AddEmbeddedControl(L, 2, Row)
             Me.ListView1.Refresh()
         End If
+        ' A progress bar stands in the list only while its download runs.
+        IsDownload = Me.ListView1.Controls.OfType(Of Controls.ProgressBarEX).Any()
     End Sub
     ''' <summary>
     ''' Sends a full request only to read the response length. Any failure yields 0, which the list
@@ -105,6 +107,7 @@ Public Class FrmMain
     Public Sub Download(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Dim HttpWRQ As HttpWebRequest
         Dim HttpWRS As HttpWebResponse
+        Dim FS As FileStream
         Try
             HttpWRQ = WebRequest.Create(sender.URL)
             HttpWRS = HttpWRQ.GetResponse
@@ -119,7 +122,7 @@ Public Class FrmMain
             Dim ChangeTexts As New ChangeTextsSafe(AddressOf Me.ChangeTexts)
             Me.Invoke(ChangeTexts, sender, sender.url, 0, size, 0, 0, sender.Row)
             ' FileMode.Create overwrites an existing file of the same name.
-            Dim FS As New FileStream(sender.SavePath, FileMode.Create)
+            FS = New FileStream(sender.SavePath, FileMode.Create)
             Dim SW As New Stopwatch
             Dim Speed As Double = 0
             Dim counting As Integer = 0
@@ -132,7 +135,7 @@ Public Class FrmMain
                 Dim bytesRead As Integer = HttpWRS.GetResponseStream.Read(buffer, 0, 4096)
                 fullsize += bytesRead
                 ' Example: 2048 of 8192 bytes gives 25.
-                Dim percent As Int16 = Math.Round((fullsize / size) * 100)
+                Dim percent As Int16 = If(size > 0, Math.Round((fullsize / size) * 100), 0)
                 Me.Invoke(ChangeTexts, sender, sender.url, fullsize, size, percent, Speed, sender.row)
                 If bytesRead = 0 Then Exit While Else FS.Write(buffer, 0, bytesRead)
                 SW.Stop()
@@ -151,6 +154,8 @@ Public Class FrmMain
             FS.Close()
             Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), sender.URL, sender.Row, False)
         Catch ex As Exception
+            HttpWRS.Close()
+            If FS IsNot Nothing Then FS.Close()
             MsgBox(ex.Message)
             Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), sender.URL, sender.Row, True)
         End Try
@@ -209,6 +214,7 @@ Public Class FrmMain
         Me.ListView1.AddEmbeddedControl(Bar, 2, sender.Row)
         Me.ListView1.RemoveEmbeddedControl(CType(sender, Control))
         Me.ListView1.Refresh()
+        IsDownload = True
         Dim BK As New Controls.BackgroundWorkerEX
         AddHandler BK.DoWork, AddressOf Download
         BK.Row = sender.Row
@@ -297,26 +303,26 @@ skip:
                             AddFile(BufferRichBox2.Lines.GetValue(j).Split("/"c)(BufferRichBox2.Lines.GetValue(j).Split("/"c).Length - 1), Getsize(BufferRichBox2.Lines.GetValue(j)), BufferRichBox2.Lines.GetValue(j))
 
                         ElseIf link.StartsWith("./") And link.EndsWith(".swf") Then
-                            Dim FullLink As String = Replace(TxtURL.Text, "http://", "")
+                            Dim FullLink As String = Mid(TxtURL.Text, InStr(TxtURL.Text, "://") + 3)
                             ' An address with no slash after the host makes InStr return 0 and
                             ' Left throw, which ends the scan.
                             FullLink = Strings.Left(FullLink, InStr(FullLink, "/") - 1)
-                            FullLink = "http://" + FullLink + "/" + Replace(BufferRichBox2.Lines.GetValue(j), "./", "")
+                            FullLink = Strings.Left(TxtURL.Text, InStr(TxtURL.Text, "://") + 2) + FullLink + "/" + Replace(BufferRichBox2.Lines.GetValue(j), "./", "")
                             BufferRichBox1.Text = Replace(BufferRichBox1.Text, FullLink, "")
                             AddFile(FullLink.Split("/")(FullLink.Split("/").Length - 1), Getsize(FullLink), FullLink)
 
                         ElseIf link.StartsWith("/") And link.EndsWith(".swf") Then
                             Dim Name As String = CStr(BufferRichBox2.Lines.GetValue(j))
-                            Dim FullLink As String = Replace(TxtURL.Text, "http://", "")
+                            Dim FullLink As String = Mid(TxtURL.Text, InStr(TxtURL.Text, "://") + 3)
                             FullLink = Strings.Left(FullLink, InStr(FullLink, "/") - 1)
                             ' Drops the leading slash before joining the path to the host.
-                            FullLink = "http://" + FullLink + "/" + Strings.Right(BufferRichBox2.Lines.GetValue(j), Name.Length - 1)
+                            FullLink = Strings.Left(TxtURL.Text, InStr(TxtURL.Text, "://") + 2) + FullLink + "/" + Strings.Right(BufferRichBox2.Lines.GetValue(j), Name.Length - 1)
                             BufferRichBox1.Text = Replace(BufferRichBox1.Text, FullLink, "")
                             AddFile(FullLink.Split("/")(FullLink.Split("/").Length - 1), Getsize(FullLink), FullLink)
                         ElseIf link.EndsWith(".swf") Then
-                            Dim FullLink As String = Replace(TxtURL.Text, "http://", "")
+                            Dim FullLink As String = Mid(TxtURL.Text, InStr(TxtURL.Text, "://") + 3)
                             FullLink = Strings.Left(FullLink, InStr(FullLink, "/") - 1)
-                            FullLink = "http://" + FullLink + "/" & BufferRichBox2.Lines.GetValue(j)
+                            FullLink = Strings.Left(TxtURL.Text, InStr(TxtURL.Text, "://") + 2) + FullLink + "/" & BufferRichBox2.Lines.GetValue(j)
                             BufferRichBox1.Text = Replace(BufferRichBox1.Text, FullLink, "")
                             AddFile(FullLink.Split("/")(FullLink.Split("/").Length - 1), Getsize(FullLink), FullLink)
                         End If
@@ -383,10 +389,11 @@ skip:
             ' then redraws the labels. The texts are updated afterwards, so new values show on the
             ' next tick.
             g.FillRectangle(Brushes.Black, New Rectangle(105, Me.ClientSize.Height - 85, Me.ClientSize.Width, 85))
-            APIs.DrawTextGlow(Me.CreateGraphics, LblInfo.Text, LblInfo.Font, LblInfo.Bounds, LblInfo.ForeColor, TextFormatFlags.Default)
-            APIs.DrawTextGlow(Me.CreateGraphics, LblName.Text, LblName.Font, LblName.Bounds, LblName.ForeColor, TextFormatFlags.Default)
-            APIs.DrawTextGlow(Me.CreateGraphics, LblSize.Text, LblSize.Font, LblSize.Bounds, LblSize.ForeColor, TextFormatFlags.Default)
-            APIs.DrawTextGlow(Me.CreateGraphics, LblStatus.Text, LblStatus.Font, LblStatus.Bounds, LblStatus.ForeColor, TextFormatFlags.Default)
+            APIs.DrawTextGlow(g, LblInfo.Text, LblInfo.Font, LblInfo.Bounds, LblInfo.ForeColor, TextFormatFlags.Default)
+            APIs.DrawTextGlow(g, LblName.Text, LblName.Font, LblName.Bounds, LblName.ForeColor, TextFormatFlags.Default)
+            APIs.DrawTextGlow(g, LblSize.Text, LblSize.Font, LblSize.Bounds, LblSize.ForeColor, TextFormatFlags.Default)
+            APIs.DrawTextGlow(g, LblStatus.Text, LblStatus.Font, LblStatus.Bounds, LblStatus.ForeColor, TextFormatFlags.Default)
+            g.Dispose()
 
             Me.LblName.Text = Me.ListView1.SelectedItems(0).Text
             Me.LblSize.Text = Me.ListView1.SelectedItems(0).SubItems(1).Text

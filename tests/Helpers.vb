@@ -8,6 +8,7 @@ Module Helpers
     Public ReadOnly Site As String = Path.Combine(Path.GetTempPath(), "flashdownloader-site-" & Process.GetCurrentProcess().Id)
     Public Const Address As String = "http://127.0.0.1:8765/"
     Private Server As Process
+    Private ChunkParts As Concurrent.BlockingCollection(Of String)
 
     ''' <summary>
     ''' Runs the application framework's own OnCreateMainForm and shows the main form it sets.
@@ -112,4 +113,42 @@ Module Helpers
                  End Try
              End Function)
     End Sub
+    ''' <summary>
+    ''' Answers each request on 127.0.0.1:8766 in chunks with no length: it writes the parts that
+    ''' the test queues, in order, and closes the connection when it takes Nothing.
+    ''' </summary>
+    Function ServeChunks() As Concurrent.BlockingCollection(Of String)
+        If ChunkParts IsNot Nothing Then Return ChunkParts
+        ChunkParts = New Concurrent.BlockingCollection(Of String)
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 8766)
+        listener.Start()
+        Dim serve As New Threading.Thread(Sub()
+                                              Do
+                                                  Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient()
+                                                      client.GetStream().Read(New Byte(4095) {}, 0, 4096)
+                                                      Dim part As String = "HTTP/1.1 200 OK" & vbCrLf & "Transfer-Encoding: chunked" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
+                                                      Do While part IsNot Nothing
+                                                          client.GetStream().Write(Text.Encoding.ASCII.GetBytes(part), 0, part.Length)
+                                                          part = ChunkParts.Take()
+                                                      Loop
+                                                  End Using
+                                              Loop
+                                          End Sub) With {.IsBackground = True}
+        serve.Start()
+        Return ChunkParts
+    End Function
+
+    Function Chunk(ByVal text As String) As String
+        Return Hex(text.Length) & vbCrLf & text & vbCrLf
+    End Function
+
+    ''' <summary>
+    ''' Lets "https://127.0.0.1:8765/" reach the stand-in site, which speaks plain http.
+    ''' </summary>
+    Class PlainHttp
+        Implements Net.IWebRequestCreate
+        Public Function Create(ByVal uri As Uri) As Net.WebRequest Implements Net.IWebRequestCreate.Create
+            Return Net.WebRequest.CreateDefault(New Uri("http" & uri.AbsoluteUri.Substring(5)))
+        End Function
+    End Class
 End Module

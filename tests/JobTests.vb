@@ -19,8 +19,9 @@ Public Class JobTests
         Find(Form, "BtnScan").PerformClick()
     End Sub
 
-    Private Sub ScanTheSiteToSave()
+    Private Sub ScanTheSiteToSave(Optional ByVal extraLink As String = Nothing)
         ServeSite()
+        If extraLink IsNot Nothing Then File.AppendAllText(Path.Combine(Site, "index.html"), "<param name=""movie"" value=""" & extraLink & """>")
         Scan(Address)
         Find(Form, "TxtSavePath").Text = SaveFolder
     End Sub
@@ -68,7 +69,9 @@ Public Class JobTests
     Public Sub ScanListsEveryLinkOnThePageAndARescanStartsAfresh()
         ServeSite()
         Scan(Address)
-        Scan(Address)
+        ' The rescan reads the page over https; the links it builds keep that scheme.
+        Net.WebRequest.RegisterPrefix("https://127.0.0.1:8765/", New PlainHttp())
+        Scan("https://127.0.0.1:8765/")
         Assert.Equal("Scan Finsh. Item Found = 6", Find(Form, "LblStatus").Text)
         Dim listed = Rows().Select(Function(i) i.Text & "|" & i.SubItems(1).Text)
         Assert.Equal({"Sample Clip.flv|" & Form.ConvertByte(1300), "absolute.swf|600 Byte", "dotted.swf|" & Form.ConvertByte(1100), "rooted.swf|900 Byte", "bare.swf|" & Form.ConvertByte(2100), "missing.swf|0 Byte"}, listed)
@@ -78,6 +81,7 @@ Public Class JobTests
         Assert.Equal(Enumerable.Range(0, 6), links.Select(Function(l) List.GetNewRow(l)).OrderBy(Function(r) r))
         Assert.All(links, Sub(l) Assert.Equal("Download", l.Text))
         Assert.Equal(Address & "videoplayback?id=clip", CType(List.GetEmbeddedControl(2, 0), LinkLabelEX).URL)
+        Assert.Equal("https://127.0.0.1:8765/rooted.swf", CType(List.GetEmbeddedControl(2, Row("rooted.swf").Index), LinkLabelEX).URL)
     End Sub
 
     <Fact>
@@ -104,6 +108,30 @@ Public Class JobTests
         File.Copy(Path.Combine(Site, "bare.swf"), Path.Combine(Site, "missing.swf"))
         Download("missing.swf", "Complete")
         Assert.Equal(File.ReadAllBytes(Path.Combine(Site, "bare.swf")), File.ReadAllBytes(Path.Combine(SaveFolder, "missing.swf")))
+    End Sub
+
+    <Fact>
+    Public Sub AReplyWithoutALengthHoldsScanUntilItEndsAndABrokenOneCanBeRetried()
+        Dim parts As Concurrent.BlockingCollection(Of String) = ServeChunks()
+        Dim ending As String = Chunk("")
+        ' The scan asks for the size first.
+        parts.Add(ending) : parts.Add(Nothing)
+        ScanTheSiteToSave("http://127.0.0.1:8766/chunked.swf")
+        Dim scan As Button = Find(Form, "BtnScan")
+        parts.Add(Chunk("a"))
+        Dim message As String = AnswerMsgBox(Sub()
+                                                 Raise(List.GetEmbeddedControl(2, Row("chunked.swf").Index), "OnClick", EventArgs.Empty)
+                                                 Assert.True(Pump(Function() Not scan.Enabled), "Scan during the download")
+                                                 parts.Add("zz" & vbCrLf) : parts.Add(Nothing)
+                                                 Assert.True(Pump(Function() List.GetEmbeddedControl(2, Row("chunked.swf").Index).Text = "Error-Redownload"))
+                                             End Sub)
+        Assert.NotEmpty(message)
+        Assert.True(Pump(Function() scan.Enabled))
+        ' The retry writes the same file, which the broken transfer must have let go.
+        Dim body As New String("b"c, 1000)
+        parts.Add(Chunk(body)) : parts.Add(ending) : parts.Add(Nothing)
+        Download("chunked.swf", "Complete")
+        Assert.Equal(body, File.ReadAllText(Path.Combine(SaveFolder, "chunked.swf")))
     End Sub
 
     <Fact>
