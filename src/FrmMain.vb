@@ -166,7 +166,7 @@ Public Class FrmMain
     ''' </summary>
     Public Sub AddFile(ByVal Name As String, ByVal Size As Integer, ByVal URL As String)
         On Error Resume Next
-        Dim Temp As New System.Windows.Forms.ListViewItem(New String() {"", ConvertByte(Size), "Download", "", 0 - 1})
+        Dim Temp As New System.Windows.Forms.ListViewItem(New String() {"", ConvertByte(Size), "Download", "", -1})
         Temp.Text = ChangeToCorectFileName(Name)
         Me.ListView1.Items.Add(Temp)
         Dim Lnk As New Controls.LinkLabelEX
@@ -202,7 +202,7 @@ Public Class FrmMain
         On Error Resume Next
         ' The row is looked up again because sorting may have moved the item since the link was
         ' created.
-        sender.Row = ListView1.GetNewRow(CType(sender, System.Object))
+        sender.Row = ListView1.GetNewRow(sender)
         Dim Bar As New Controls.ProgressBarEX
         Bar.Maximum = 100
         Bar.Minimum = 0
@@ -235,8 +235,7 @@ Public Class FrmMain
     ''' one blocking size request on the UI thread.
     ''' </summary>
     Private Sub BtnScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnScan.Click
-        Dim Sum As String = "Scan Address."
-        Me.LblStatus.Text = Sum
+        Me.LblStatus.Text = "Scan Address."
         ' Timer1 overwrites Enabled on every tick, so the state set here, including on the early
         ' exits below, lasts at most until the next tick.
         Me.BtnScan.Enabled = False
@@ -361,7 +360,7 @@ skip:
         Dim Item As Object
         While Controls.MoveNext
             Item = Controls.Current
-            Item.Row = ListView1.GetNewRow(CType(Item, System.Object))
+            Item.Row = ListView1.GetNewRow(Item)
         End While
         If TypeOf Controls Is IDisposable Then
             TryCast(Controls, IDisposable).Dispose()
@@ -383,7 +382,6 @@ skip:
             BtnScan.Enabled = False
         End If
         If Me.ListView1.SelectedItems.Count > 0 Then
-            On Error Resume Next
             Dim g As Graphics = Me.CreateGraphics()
             ' Repaints the bottom glass strip from x = 105, matching the 85-pixel bottom margin,
             ' then redraws the labels. The texts are updated afterwards, so new values show on the
@@ -397,7 +395,7 @@ skip:
 
             Me.LblName.Text = Me.ListView1.SelectedItems(0).Text
             Me.LblSize.Text = Me.ListView1.SelectedItems(0).SubItems(1).Text
-            Me.LblInfo.Text = Me.Listview1.SelectedItems(0).ToolTipText
+            Me.LblInfo.Text = Me.ListView1.SelectedItems(0).ToolTipText
         End If
     End Sub
     Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
