@@ -35,19 +35,13 @@ Public Class FrmMain
         ' The progress bar is found by Name, which LinkLabel_Click sets to the URL. Its Row is
         ' copied back to the worker first, so after a column sort this update already targets the
         ' row the item moved to.
-        Dim Controls As IEnumerator = Me.ListView1.Controls.GetEnumerator
-        Dim Item As Object
-        While Controls.MoveNext
-            Item = Controls.Current
+        For Each Item As Object In Me.ListView1.Controls
             If Item.Name = URL Then
                 Item.Value = percent
                 sender.Row = Item.Row
                 Row = Item.Row
             End If
-        End While
-        If TypeOf Controls Is IDisposable Then
-            TryCast(Controls, IDisposable).Dispose()
-        End If
+        Next
         ListView1.Items(Row).SubItems(1).Text = ConvertByte(length)
         ListView1.Items(Row).SubItems(2).Text = percent
         ListView1.Items(Row).ToolTipText = ConvertByte(position) + " of " + ConvertByte(length) + " (" + CStr(percent) + " %)"
@@ -356,15 +350,9 @@ skip:
         Me.ListView1.ListViewItemSorter = New Controls.ListViewItemComparer(e.Column, Me.ListView1.Sorting)
         ' Items have moved, so each embedded control's Row is recomputed. ChangeTexts then passes
         ' the new row on to running downloads.
-        Dim Controls As IEnumerator = Me.ListView1.Controls.GetEnumerator
-        Dim Item As Object
-        While Controls.MoveNext
-            Item = Controls.Current
+        For Each Item As Object In Me.ListView1.Controls
             Item.Row = ListView1.GetNewRow(Item)
-        End While
-        If TypeOf Controls Is IDisposable Then
-            TryCast(Controls, IDisposable).Dispose()
-        End If
+        Next
     End Sub
     ''' <summary>
     ''' Fires every millisecond. Scan is enabled only while the network is available and IsDownload
