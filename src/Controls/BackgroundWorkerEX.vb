@@ -4,31 +4,31 @@ Namespace Controls
 ''' handlers need no separate lookup.
 ''' </summary>
 Public Class BackgroundWorkerEX : Inherits ComponentModel.BackgroundWorker
-    Private U As String
-    Private S As String
-    Private C As Integer
+    Private _URL As String
+    Private _SavePath As String
+    Private _Row As Integer
     Public Property SavePath As String
         Get
-            Return S
+            Return _SavePath
         End Get
         Set(ByVal Value As String)
-            S = Value
+            _SavePath = Value
         End Set
     End Property
     Public Property URL() As String
         Get
-            Return U
+            Return _URL
         End Get
         Set(ByVal Value As String)
-            U = Value
+            _URL = Value
         End Set
     End Property
     Public Property Row() As Integer
         Get
-            Return C
+            Return _Row
         End Get
         Set(ByVal Value As Integer)
-            C = Value
+            _Row = Value
         End Set
     End Property
 End Class

@@ -4,22 +4,22 @@ Namespace Controls
 ''' entry.
 ''' </summary>
 Public Class LinkLabelEX : Inherits LinkLabel
-    Private U As String
-    Private C As Integer
+    Private _URL As String
+    Private _Row As Integer
     Public Property URL() As String
         Get
-            Return U
+            Return _URL
         End Get
         Set(ByVal Value As String)
-            U = Value
+            _URL = Value
         End Set
     End Property
     Public Property Row() As Integer
         Get
-            Return C
+            Return _Row
         End Get
         Set(ByVal Value As Integer)
-            C = Value
+            _Row = Value
         End Set
     End Property
 End Class

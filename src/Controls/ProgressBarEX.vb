@@ -3,22 +3,22 @@ Namespace Controls
 ''' Progress bar that carries a web address and a list row index, tying it to one list entry.
 ''' </summary>
 Public Class ProgressBarEX : Inherits ProgressBar
-    Private U As String
-    Private C As Integer
+    Private _URL As String
+    Private _Row As Integer
     Public Property URL() As String
         Get
-            Return U
+            Return _URL
         End Get
         Set(ByVal Value As String)
-            U = Value
+            _URL = Value
         End Set
     End Property
     Public Property Row() As Integer
         Get
-            Return C
+            Return _Row
         End Get
         Set(ByVal Value As Integer)
-            C = Value
+            _Row = Value
         End Set
     End Property
 End Class
