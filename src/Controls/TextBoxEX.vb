@@ -4,53 +4,53 @@ Namespace Controls
 ''' is clicked, and reappears when focus leaves an empty box.
 ''' </summary>
 Public Class TextBoxEX : Inherits TextBox
-    Private WaTe As String
-    Private WaCo As Color = Color.FromName("GrayText")
-    Private WaAl As HorizontalAlignment = HorizontalAlignment.Left
-    Private WithEvents L As Label
+    Private _WatermarkText As String
+    Private _WatermarkColor As Color = Color.FromName("GrayText")
+    Private _WatermarkAlign As HorizontalAlignment = HorizontalAlignment.Left
+    Private WithEvents Watermark As Label
     Sub New()
         MyBase.New()
-        L = New Label
-        ' WaTe is still Nothing here, so the hint stays blank until WatermarkText is set.
-        L.Text = WaTe
-        L.ForeColor = WaCo
-        L.TextAlign = ContentAlignment.MiddleLeft
-        ' Filling the whole box means clicks land on the label, not the text box, so L_Click must
-        ' pass focus on.
-        L.Dock = DockStyle.Fill
-        L.Cursor = Cursors.IBeam
-        Me.Controls.Add(L)
+        Watermark = New Label
+        ' _WatermarkText is still Nothing here, so the hint stays blank until WatermarkText is set.
+        Watermark.Text = _WatermarkText
+        Watermark.ForeColor = _WatermarkColor
+        Watermark.TextAlign = ContentAlignment.MiddleLeft
+        ' Filling the whole box means clicks land on the label, not the text box, so Watermark_Click
+        ' must pass focus on.
+        Watermark.Dock = DockStyle.Fill
+        Watermark.Cursor = Cursors.IBeam
+        Me.Controls.Add(Watermark)
     End Sub
     Property WatermarkText() As String
         Get
-            Return WaTe
+            Return _WatermarkText
         End Get
         Set(ByVal value As String)
-            WaTe = value
-            L.Text = WaTe
+            _WatermarkText = value
+            Watermark.Text = _WatermarkText
         End Set
     End Property
     Property WatermarkColor() As Color
         Get
-            Return WaCo
+            Return _WatermarkColor
         End Get
         Set(ByVal value As Color)
-            WaCo = value
-            L.ForeColor = WaCo
+            _WatermarkColor = value
+            Watermark.ForeColor = _WatermarkColor
         End Set
     End Property
     Property WatermarkAlign() As HorizontalAlignment
         Get
-            Return WaAl
+            Return _WatermarkAlign
         End Get
         Set(ByVal value As HorizontalAlignment)
-            WaAl = value
-            If WaAl = HorizontalAlignment.Left Then
-                L.TextAlign = ContentAlignment.MiddleLeft
-            ElseIf WaAl = HorizontalAlignment.Center Then
-                L.TextAlign = ContentAlignment.MiddleCenter
-            ElseIf WaAl = HorizontalAlignment.Right Then
-                L.TextAlign = ContentAlignment.MiddleRight
+            _WatermarkAlign = value
+            If _WatermarkAlign = HorizontalAlignment.Left Then
+                Watermark.TextAlign = ContentAlignment.MiddleLeft
+            ElseIf _WatermarkAlign = HorizontalAlignment.Center Then
+                Watermark.TextAlign = ContentAlignment.MiddleCenter
+            ElseIf _WatermarkAlign = HorizontalAlignment.Right Then
+                Watermark.TextAlign = ContentAlignment.MiddleRight
             End If
         End Set
     End Property
@@ -60,16 +60,16 @@ Public Class TextBoxEX : Inherits TextBox
     ''' </summary>
     Private Sub TextBoxEX_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Me.LostFocus
         If Me.Text = "" Then
-            L.Visible = True
+            Watermark.Visible = True
         End If
     End Sub
-    Private Sub L_Click(ByVal sender As Object, ByVal e As EventArgs) Handles L.Click
-        L.Visible = False
+    Private Sub Watermark_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Watermark.Click
+        Watermark.Visible = False
         Me.Select()
     End Sub
     Private Sub TextBoxEX_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.TextChanged
         If Me.Text <> "" Then
-            L.Visible = False
+            Watermark.Visible = False
         End If
     End Sub
 End Class
